@@ -1369,7 +1369,7 @@ Public Class LIST_KAMOKU
             If KMK.SeqNo = 0 Then
             Else
                 T += KMK.TangenJisuu(intMonth)
-                P += CL.L_JD_JISUU.GetTukiJisuu(N_NEN, KMK.SeqNo, intMonth)
+                P += CL.L_JD_JISUU.GetTukiJisuu(N_NEN, clsUtil.科目連番変換(KMK.SubjectCd, KMK.SeqNo, KMK.BaseFlg), intMonth)
             End If
         Next
         ' Index 0 is a boxed Integer and index 1 a boxed Decimal, so callers must unbox each

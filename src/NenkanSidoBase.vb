@@ -278,12 +278,7 @@ Public Class NenkanSidoBase
 
     '指定位置(内容座標)の単元
     Private Function TangenAt(ByVal cp As Point) As WK_TANGEN
-        For Each KMK As WK_KAMOKU In N_KAMOKU
-            If KMK.SeqNo = 0 Then Continue For
-            Dim T As WK_TANGEN = KMK.TangenAt(cp)
-            If T IsNot Nothing Then Return T
-        Next
-        Return Nothing
+        Return N_KAMOKU.Select(Function(k) k.TangenAt(cp)).FirstOrDefault(Function(t) t IsNot Nothing)
     End Function
 
     '移動マーク(単元の左端/右端)

@@ -179,4 +179,59 @@ Public Class PanelTests
             f.rdbColor1.Checked = True
         End Using
     End Sub
+
+    'パネルの保護メソッド(マウス)を呼ぶ
+    Private Shared Sub Mouse(p As NenkanSidoBase, name As String, pt As Point)
+        GetType(NenkanSidoBase).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0)})
+    End Sub
+
+    '内容座標を画面座標に
+    Private Shared Function Screen(p As NenkanSidoBase, r As Rectangle) As Point
+        Return New Point(r.Left + r.Width \ 2 + NenkanSidoConst.C_科目幅 - p.P_HS.Value, r.Top + r.Height \ 2 + NenkanSidoConst.C_月高さ - p.P_VS.Value)
+    End Function
+
+    <Fact>
+    Public Sub J2_スクロールした先で行事予定の下マークを押すと次の行が出る()
+        Using f = TestEnv.OpenForm()
+            Dim p = f.pnlSido
+            Dim S = N_UPDOWN.First(Function(x) Not x.Up)
+            p.P_HS.Value = Math.Min(S.Box.Left - 10, p.P_HS.Maximum - p.P_HS.LargeChange + 1)
+            Mouse(p, "OnMouseDown", Screen(p, S.Box))
+            Assert.Equal(1, N_KAMOKU(0).YOTEI(S.MONTH).Offset)
+            Assert.Contains(N_UPDOWN, Function(x) x.Up AndAlso x.MONTH = S.MONTH)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J4_単元の上で止まると名前が出る()
+        Using f = TestEnv.OpenForm()
+            Dim t = Kamoku().TANGEN(1)
+            Mouse(f.pnlSido, "OnMouseMove", Screen(f.pnlSido, t.Box))
+            Dim sw = Stopwatch.StartNew()
+            While Not f.ttpSido.Visible AndAlso sw.ElapsedMilliseconds < 3000
+                Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            End While
+            Assert.True(f.ttpSido.Visible)
+            Assert.Equal(t.TangenNm, f.ttpSido.Label1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J21_デバッグ出力に科目と単元と枠()
+        Environment.SetEnvironmentVariable("NENKAN_CHOKOZAI", "1")
+        Dim sw As New IO.StringWriter, o = Console.Out
+        Try
+            Using f = TestEnv.OpenForm()
+                Console.SetOut(sw)
+                f.ComButton1.PerformClick()
+            End Using
+        Finally
+            Console.SetOut(o)
+            Environment.SetEnvironmentVariable("NENKAN_CHOKOZAI", Nothing)
+        End Try
+        Dim t = Kamoku().TANGEN(1)
+        Assert.Contains(Kamoku().KamokuNm, sw.ToString())
+        Assert.Contains(String.Format("  {0} {1}時間 枠{2}-", t.TangenNm, t.Jisuu, Kamoku().JISU.IndexOf(t.JISU(0))), sw.ToString())
+    End Sub
 End Class

@@ -5,6 +5,8 @@ Imports ComDB.DBGlobal
 Imports ComShare
 Imports ComTeacher
 
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("PRJNenkanSido.Tests")>
+
 Namespace PRJ_Syuuan
 
     Public Class F_WeekPlan

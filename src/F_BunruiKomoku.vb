@@ -95,13 +95,17 @@ Public Class F_BunruiKomoku
     End Sub
 
     ''' <summary>
-    ''' OK：削除した分類を単元から外し、一覧を P_TCN に戻す(保存は ProcExecute)
+    ''' OK：削除した分類を全学年の単元から外し、一覧を P_TCN に戻す(保存は ProcExecute)
     ''' </summary>
     Private Sub btnOK_Click() Handles btnOK.Click
         For Each id As Integer In _削除
             N_KAMOKU.UnsetBunrui(id)
         Next
         N_KAMOKU.SaveData(P_TCN, clsGlobal.C_CL)
+        '他の学年の単元からも外す
+        For Each B As TC_KYOKASHO_BUNRUI_KOMOKU In P_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.ToArray()
+            If _削除.Contains(B.BunruiId) Then P_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.Remove(B)
+        Next
 
         Dim L As LIST_TC_BUNRUI_KOMOKU = P_TCN.L_TC_BUNRUI_KOMOKU
         L.Clear()

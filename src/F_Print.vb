@@ -60,6 +60,8 @@ Public Class F_Print
         Controls.AddRange(New Control() {grp1, grp2})
         AddHandler _rdbColor(0).CheckedChanged, Sub() SetColorItems()
         AddHandler btnOK.Click, AddressOf btnOK_Click
+        ' OK は処理のあとで閉じる
+        btnOK.DialogResult = DialogResult.None
     End Sub
 
     Protected Overrides Sub OnLoad(e As EventArgs)
@@ -99,28 +101,44 @@ Public Class F_Print
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs)
+        '選んだ印刷形式
+        Dim intKind As Integer = 0
+        For i As Integer = 0 To 4
+            If _rdbKind(i).Checked Then intKind = i
+        Next
+        Dim strPath As String = ""
+        If Not P_PRINT Then
+            '保存先を選ばなければ、設定を変えずに画面に残る
+            strPath = SaveFileName(N_NEN & "年_" & 形式名(intKind) & ".xlsx")
+            If strPath = "" Then Exit Sub
+        End If
         With P_印刷情報
-            .印刷形式 = Array.FindIndex(_rdbKind, Function(r) r.Checked)
+            .印刷形式 = intKind
             .道徳印刷 = _chk(0).Checked
             .印刷日 = _chk(1).Checked
             .合計出力 = _chk(2).Checked
             .色付け種類 = If(_rdbColor(0).Checked, 0, 1)
             .色付けパターン = _cmbPattern.SelectedIndex
-            Dim ID() As Integer = _cmbColor.Select(Function(c) CType(c.SelectedItem, NenkanSidoComboItem).ID).ToArray()
-            .色付け1 = ID(0) : .色付け2 = ID(1) : .色付け3 = ID(2) : .色付け4 = ID(3)
+            .色付け1 = CType(_cmbColor(0).SelectedItem, NenkanSidoComboItem).ID
+            .色付け2 = CType(_cmbColor(1).SelectedItem, NenkanSidoComboItem).ID
+            .色付け3 = CType(_cmbColor(2).SelectedItem, NenkanSidoComboItem).ID
+            .色付け4 = CType(_cmbColor(3).SelectedItem, NenkanSidoComboItem).ID
         End With
         If P_PRINT Then
             CreateReport().ShowPreview(Me)
         Else
-            Using dlg As New SaveFileDialog With {.Filter = "Excel ファイル|*.xlsx", .FileName = N_NEN & "年_" & 形式名(P_印刷情報.印刷形式) & ".xlsx"}
-                If dlg.ShowDialog(Me) = DialogResult.OK Then
-                    Export(dlg.FileName)
-                Else
-                    DialogResult = DialogResult.None
-                End If
-            End Using
+            Export(strPath)
         End If
+        DialogResult = DialogResult.OK
     End Sub
+
+    '保存するファイル(キャンセルなら空。テストでは上書きして答える)
+    Protected Overridable Function SaveFileName(strName As String) As String
+        Using dlg As New SaveFileDialog With {.Filter = "Excel ファイル|*.xlsx", .FileName = strName}
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return ""
+            Return dlg.FileName
+        End Using
+    End Function
 #End Region
 
 #Region "共通"
@@ -132,7 +150,18 @@ Public Class F_Print
             P_合計出力 = .合計出力
             P_色付けパターン = .色付けパターン
             Dim LST As List(Of NenkanSidoComboItem) = ColorItems(.色付け種類 = 0)
-            P_色付け情報 = New Integer() {.色付け1, .色付け2, .色付け3, .色付け4}.Where(Function(id) id <> 0).Select(Function(id) LST.Find(Function(c) c.ID = id)).Where(Function(c) c IsNot Nothing).ToList()
+            '色の番号は欄の番号なので、空欄も詰めずに空の項目(ID 0)で残す。後ろの空欄は除く
+            P_色付け情報 = New List(Of NenkanSidoComboItem)
+            Dim intCount As Integer = 0
+            For Each id As Integer In New Integer() {.色付け1, .色付け2, .色付け3, .色付け4}
+                Dim ITEM As New NenkanSidoComboItem
+                For Each C As NenkanSidoComboItem In LST
+                    If id <> 0 AndAlso C.ID = id Then ITEM = C
+                Next
+                P_色付け情報.Add(ITEM)
+                If ITEM.ID <> 0 Then intCount = P_色付け情報.Count
+            Next
+            P_色付け情報.RemoveRange(intCount, P_色付け情報.Count - intCount)
         End With
         P_LineHeight = 0.4F / 2.54F
     End Sub
@@ -221,6 +250,7 @@ Public Class F_Print
         rpt.PageHeader.Height = H0
         '色付けの凡例(パネル形式・月別単元配当表・行事覧月横)
         For i As Integer = 0 To If(P_印刷情報.印刷形式 <= 2, P_色付け情報.Count, 0) - 1
+            If P_色付け情報(i).ID = 0 Then Continue For
             Dim X As Single = 5 + i * 2.3F
             rpt.PageHeader.Controls.Add(New Picture With {.Image = PrintColorImage(40, 20, True, i = 0, i = 1, i = 2, i = 3), .Left = X, .Top = 0.05F, .Width = 0.4F, .Height = P_色凡例高さ})
             t = ReportUnility.CreateTextBox(rpt.PageHeader.Controls, P_色凡例フォント, X + 0.45F, 0.05F, 1.8F, P_色凡例高さ)

@@ -290,7 +290,7 @@ Public Class NenkanSidoBase
     Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
         MyBase.OnMouseDown(e)
         Focus()
-        If N_KAMOKU Is Nothing OrElse e.X < C_科目幅 OrElse e.Y < C_月高さ Then Return
+        If N_KAMOKU Is Nothing OrElse e.X < C_科目幅 OrElse e.Y < C_月高さ OrElse e.Y >= C_月高さ + ViewH Then Return
         Dim cp As Point = ToContent(e.Location)
         Dim T As WK_TANGEN = TangenAt(cp)
 
@@ -339,7 +339,7 @@ Public Class NenkanSidoBase
             Invalidate()
             Return
         End If
-        Dim T As WK_TANGEN = If(e.X < C_科目幅 OrElse e.Y < C_月高さ, Nothing, TangenAt(ToContent(e.Location)))
+        Dim T As WK_TANGEN = If(e.X < C_科目幅 OrElse e.Y < C_月高さ OrElse e.Y >= C_月高さ + ViewH, Nothing, TangenAt(ToContent(e.Location)))
         If T Is Nothing Then
             HideToolTip()
         Else

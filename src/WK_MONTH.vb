@@ -6,7 +6,7 @@ Imports ComTeacher
 ''' 月の列：授業日数と画面上の幅・位置
 ''' </summary>
 Partial Public Class WK_MONTH
-    '授業日数(平日から休日を除いた日数)
+    '授業日数(学期中の平日から休日を除いた日数)
     Public Property DAYS As Integer = 0
     '幅
     Public Property W As Integer = 0
@@ -38,6 +38,13 @@ Partial Public Class DIC_MONTH
             For i As Integer = 1 To Date.DaysInMonth(Y, M)
                 Dim DT As New Date(Y, M, i)
                 If DT.DayOfWeek = DayOfWeek.Saturday OrElse DT.DayOfWeek = DayOfWeek.Sunday Then Continue For
+
+                '学期の外の日は授業日数に含めない
+                Dim blnGakki As Boolean = False
+                For Each P As TC_PERIOD In TCN.L_TC_PERIOD.LIST
+                    If P.FromDate <= DT AndAlso DT <= P.ToDate Then blnGakki = True
+                Next
+                If Not blnGakki Then Continue For
 
                 '休日は授業日数に含めない
                 Dim LST As LIST_TC_ZENKO_YOTEI = TCN.TC.L_TC_YOTEI.FIndZenko(DT)

@@ -298,6 +298,8 @@ Namespace ComTeacher
 
         Public Sub Update(db As clsDB, kbn As String)
             db.Save("TC_BUNRUI_KOMOKU", Me, Function(r) False)
+            ' 無くなった分類と単元の結び付きも消す（データベースの削除と同じ）
+            db.Delete("TC_KYOKASHO_BUNRUI_KOMOKU", Function(r) Not Exists(Function(b) b.BunruiId = CInt(r("BunruiId"))))
         End Sub
 
         Public Function NewId() As Integer

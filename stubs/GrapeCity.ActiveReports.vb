@@ -48,6 +48,11 @@ Namespace GrapeCity.ActiveReports.SectionReportModel
 
     Public Class ControlCollection
         Inherits List(Of ReportControl)
+
+        ''' <summary>同じ部品は１度だけ持つ</summary>
+        Public Shadows Sub Add(c As ReportControl)
+            If Not Contains(c) Then MyBase.Add(c)
+        End Sub
     End Class
 
     Public Class Line

@@ -175,8 +175,13 @@ Namespace PRJ_Syuuan
         Private Sub btnOK_Click() Handles btnOK.Click
             Dim L As New List(Of TC_PERIOD)
             For Each r As DataGridViewRow In grdGaki.Rows
-                L.Add(New TC_PERIOD With {.Gakisei = If(rdb3.Checked, 1, 2), .Gaki = CInt(r.Cells(0).Value),
-                    .FromDate = CDate(r.Cells(1).Value), .ToDate = CDate(r.Cells(2).Value)})
+                ' 読めない日付の行があれば保存せずに戻る
+                Dim F, T As Date
+                If Not Date.TryParse(Convert.ToString(r.Cells(1).Value), F) OrElse Not Date.TryParse(Convert.ToString(r.Cells(2).Value), T) Then
+                    MessageBox.Show(Me, r.Cells(0).Value & "学期の日付を読めません。", Text)
+                    Exit Sub
+                End If
+                L.Add(New TC_PERIOD With {.Gakisei = If(rdb3.Checked, 1, 2), .Gaki = CInt(r.Cells(0).Value), .FromDate = F, .ToDate = T})
             Next
             書込(Sub() G_DB.Save("TC_PERIOD", L, Function(r) False))
             DialogResult = DialogResult.OK

@@ -70,9 +70,11 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub カテゴリーの削除で単元から外れ空の名前は断られる()
+    Public Sub カテゴリーの削除で全学年の単元から外れ空の名前は断られる()
         Dim f = TestEnv.OpenForm()
-        Dim B = C_TCN.L_TC_BUNRUI_KOMOKU.First(Function(x) N_KAMOKU.HaveBunrui(x.BunruiId))
+        ' 他の学年の単元にも付いている分類
+        Dim B = C_TCN.L_TC_BUNRUI_KOMOKU.First(Function(x) N_KAMOKU.HaveBunrui(x.BunruiId) AndAlso
+            C_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.Exists(Function(l) l.Nen <> N_NEN AndAlso l.BunruiId = x.BunruiId))
         Dim 件数 = C_TCN.L_TC_BUNRUI_KOMOKU.Count
 
         Using dlg As New BunruiDlg With {.P_TCN = C_TCN}
@@ -91,8 +93,12 @@ Public Class FormsTests
 
         Assert.False(N_KAMOKU.HaveBunrui(B.BunruiId))
         Assert.DoesNotContain(B, C_TCN.L_TC_BUNRUI_KOMOKU)
-        Assert.DoesNotContain(C_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU, Function(x) x.Nen = N_NEN AndAlso x.BunruiId = B.BunruiId)
-        f.Close()
+        Assert.DoesNotContain(C_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU, Function(x) x.BunruiId = B.BunruiId)
+        ' 閉じて保存すると、データファイルにもどの学年の結び付きも残らない
+        f.btnClose.PerformClick()
+        Dim db As New ComLib.DB.clsDB
+        db.Connect(P_DataFile, True)
+        Assert.DoesNotContain(db.Load(Of ComTeacher.TC_KYOKASHO_BUNRUI_KOMOKU)("TC_KYOKASHO_BUNRUI_KOMOKU"), Function(x) x.BunruiId = B.BunruiId)
     End Sub
 
 End Class

@@ -10,11 +10,15 @@ Public Class ModelTests
     End Function
 
     <Fact>
-    Public Sub 月の授業日数は平日から休日を除き幅は日数分()
+    Public Sub 月の授業日数は学期中の平日から休日を除き幅は日数分()
         Using f = TestEnv.OpenForm()
-            '2026年4月：平日22日、4/29(昭和の日)が休日
-            Assert.Equal(21, N_MONTH(4).DAYS)
-            Assert.Equal(21 * N_DAYW, N_MONTH(4).W)
+            '2026年4月：1学期は4/6から(平日19日)、4/29(昭和の日)が休日
+            Assert.Equal(18, N_MONTH(4).DAYS)
+            Assert.Equal(18 * N_DAYW, N_MONTH(4).W)
+            '7月は1学期の終わり(7/20)まで、8月は授業日が無く幅も無い
+            Assert.Equal(14, N_MONTH(7).DAYS)
+            Assert.Equal(0, N_MONTH(8).DAYS)
+            Assert.Equal(0, N_MONTH(8).W)
             Assert.Equal(N_MONTH(4).W, N_MONTH(5).X)
             Assert.Equal({4, 5, 6, 7, 8, 9, 10, 11, 12, 1, 2, 3}, N_MONTH.Keys.ToArray())
             Assert.Equal(N_MONTH(3).X + N_MONTH(3).W, N_MONTH.P_IMAGE.Width)

@@ -65,6 +65,12 @@ Public Class PanelTests
             Dim n = N_KAMOKU.Sum(Function(k) k.TANGEN.Sum(Function(t) t.JISU.Where(Function(x) x.MONTH = 4 AndAlso Not x.OverFlow).Count()))
             Assert.True(n > 0)
             Assert.Equal(CDec(n), N_KAMOKU.TotalJisuu(clsGlobal.C_CL, 4)(0))
+            '時数の行を押しても、その下に隠れた単元は選ばれない
+            Dim p = f.pnlSido
+            Dim y = p.ClientSize.Height - p.P_HS.Height - NenkanSidoConst.C_時数高さ \ 2
+            Dim u = N_KAMOKU.SelectMany(Function(k) k.TANGEN).First(Function(x) x.Box.Contains(x.Box.Left + 1, y - NenkanSidoConst.C_月高さ + p.P_VS.Value))
+            Mouse(p, "OnMouseDown", New Point(u.Box.Left + 1 + NenkanSidoConst.C_科目幅 - p.P_HS.Value, y))
+            Assert.False(u.Selected)
             f.chkJisuu.Checked = False
         End Using
     End Sub

@@ -40,11 +40,12 @@ Public Class PrintTests
             Dim t = Box(r, "ひらがなをかこう")
             Assert.Equal(N_KAMOKU.First(Function(k) k.KamokuNm = "国語").PrintX, t.Left, 3)
             Assert.Equal("20", RightOf(r, t).Text)
-            Assert.Equal(12, Boxes(r).Where(Function(x) x.Text.EndsWith(vbCrLf & "月")).Count())
+            '授業日の無い8月は行が無い
+            Assert.Equal(11, Boxes(r).Where(Function(x) x.Text.EndsWith(vbCrLf & "月")).Count())
             Assert.Contains(Boxes(r), Function(x) x.Text.Contains("始業式"))
             Assert.Contains(Boxes(r), Function(x) x.Text.Contains("昭和の日") AndAlso x.ForeColor = Color.Red)
             '合計行は月ごと・科目ごと、合計なしでは無い
-            Assert.Equal(12 * 5, Boxes(r).Where(Function(x) x.Text = "合計").Count())
+            Assert.Equal(11 * 5, Boxes(r).Where(Function(x) x.Text = "合計").Count())
             Dim r2 = Dialog(1, Sub(i) i.合計出力 = False).CreateReport()
             Assert.DoesNotContain(Boxes(r2), Function(x) x.Text = "合計")
         End Using
@@ -60,14 +61,9 @@ Public Class PrintTests
             Assert.True(t.Left < m5.Left + m5.Width)
             Assert.Equal("10", RightOf(r, t).Text)
             Assert.Contains(Boxes(r), Function(x) x.Text.Contains("こどもの日") AndAlso x.Left >= m5.Left AndAlso x.ForeColor = Color.Red)
-            Dim n = r.Pages(0).OfType(Of Line).Count()
-            Dim d = N_MONTH(8).DAYS
-            N_MONTH(8).DAYS = 0
-            Dim r2 = Dialog(2).CreateReport()
-            N_MONTH(8).DAYS = d
-            Assert.DoesNotContain(Boxes(r2), Function(x) x.Text = "8月")
-            Assert.True(Box(r2, "9月").Width > m4.Width)
-            Assert.True(r2.Pages(0).OfType(Of Line).Count() < n)
+            Assert.Equal(0, N_MONTH(8).DAYS)
+            Assert.DoesNotContain(Boxes(r), Function(x) x.Text = "8月")
+            Assert.Equal(m4.Left + m4.Width * 4, Box(r, "9月").Left, 3)
         End Using
     End Sub
 
@@ -101,23 +97,32 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J19_パネル形式_選んだ項目の単元に色と凡例()
+    Public Sub J19_パネル形式_選んだ項目の単元に欄の番号の色と凡例()
         Using f = TestEnv.OpenForm()
+            '色1は空欄、色2に項目
             Dim r = Dialog(0, Sub(i)
                                   i.色付け種類 = 1
-                                  i.色付け1 = 1
+                                  i.色付け2 = 1
                               End Sub).CreateReport()
-            Box(r, "A(1) 善悪の判断、自律、自由と責任")
+            Assert.Equal(5 + 2.3F + 0.45F, Box(r, "A(1) 善悪の判断、自律、自由と責任").Left, 3)
             Dim strip = CType(r.Pages(0).OfType(Of Picture).First(Function(p) p.Image.Width > 100).Image, Bitmap)
             Dim at = Function(nm As String)
                          Dim b = N_KAMOKU.SelectMany(Function(k) k.TANGEN).First(Function(x) x.TangenNm = nm).Box
                          Return strip.GetPixel(NenkanSidoConst.C_科目幅 + b.X + 3, NenkanSidoConst.C_月高さ + b.Y + 3)
                      End Function
-            Assert.NotEqual(Color.White.ToArgb(), at("かぼちゃのつる").ToArgb())
+            Assert.Equal(NenkanSidoUtility.PrintColorImage(1, 1, True, False, True, False, False).GetPixel(0, 0).ToArgb(), at("かぼちゃのつる").ToArgb())
             Assert.Equal(Color.White.ToArgb(), at("はしのうえのおおかみ").ToArgb())
             Assert.Equal(Color.White.ToArgb(), at("ひらがなをかこう").ToArgb())
         End Using
     End Sub
+
+    ' 保存先を選ばない(キャンセル)
+    Private Class 取消Print
+        Inherits F_Print
+        Protected Overrides Function SaveFileName(strName As String) As String
+            Return ""
+        End Function
+    End Class
 
     Private Shared Function Export(kind As Integer) As IXLWorksheet
         Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xlsx")
@@ -146,6 +151,14 @@ Public Class PrintTests
             Assert.Equal("5月", ws.Cell(4 + n, 1).GetString())
             Dim tot = Cell(ws, "時数")
             Assert.Equal(CInt(N_KAMOKU.TangenTotalJisuu(clsGlobal.C_CL, 4)(0)).ToString(), ws.Cell(4, tot.Address.ColumnNumber).GetString())
+            '保存をキャンセルすると画面は閉じず、印刷情報(パネル形式)も変わらない
+            Dim info As New TC_年間指導計画印刷情報 With {.Nen = 1, .印刷形式 = 0}
+            Using dlg As New 取消Print With {.P_SY = ComDB.DBGlobal.G_SY, .P_TCN = clsGlobal.C_TCN, .P_CL = clsGlobal.C_CL, .P_印刷情報 = info, .P_XLSX = New ExcelUtility, .P_PRINT = False}
+                dlg.Show()
+                dlg.btnOK.PerformClick()
+                Assert.Equal(DialogResult.None, dlg.DialogResult)
+                Assert.Equal(0, info.印刷形式)
+            End Using
         End Using
     End Sub
 

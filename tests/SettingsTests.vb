@@ -67,13 +67,25 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J16_２学期制にすると枠の学期が変わる()
+    Public Sub J16_学期を変えると授業日数と枠の学期が変わる()
         Using f = TestEnv.OpenForm()
             Assert.Contains(N_KAMOKU.Skip(1).SelectMany(AddressOf 枠), Function(j) j.GAKI = 3)
-            答える(Of PRJ_Syuuan.F_Gakki)(Sub(d) d.rdb2.Checked = True)
+            Dim X9 = N_MONTH(9).X
+            '２学期制にして、前期を 4/6～7/31、後期を 9/1～ とする
+            答える(Of PRJ_Syuuan.F_Gakki)(
+                Sub(d)
+                    d.rdb2.Checked = True
+                    d.grdGaki.Rows(0).Cells(1).Value = New Date(G_Nendo, 4, 6).ToString("yyyy/MM/dd")
+                    d.grdGaki.Rows(0).Cells(2).Value = New Date(G_Nendo, 7, 31).ToString("yyyy/MM/dd")
+                    d.grdGaki.Rows(1).Cells(1).Value = New Date(G_Nendo, 9, 1).ToString("yyyy/MM/dd")
+                End Sub)
             押す(f.btnGakkiSet)
-            '4～9月が前期、10～3月が後期
-            Assert.All(N_KAMOKU.Skip(1).SelectMany(AddressOf 枠), Sub(j) Assert.Equal(If(j.MONTH >= 4 AndAlso j.MONTH <= 9, 1, 2), j.GAKI))
+            '7月は 7/31 までの平日 23 日に広がり、後ろの月がずれる
+            Assert.Equal(23, N_MONTH(7).DAYS)
+            Assert.Equal(X9 + 9 * N_DAYW, N_MONTH(9).X)
+            Assert.Equal(0, N_MONTH(8).W)
+            '4～7月が前期、9～3月が後期
+            Assert.All(N_KAMOKU.Skip(1).SelectMany(AddressOf 枠).Where(Function(j) j.MONTH <> 8), Sub(j) Assert.Equal(If(j.MONTH >= 4 AndAlso j.MONTH <= 7, 1, 2), j.GAKI))
         End Using
     End Sub
 

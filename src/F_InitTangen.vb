@@ -39,10 +39,23 @@ Public Class F_InitTangen
     ''' </summary>
     Private Sub btnOK_Click() Handles btnOK.Click
         単元消去(P_TCN)
-        For Each T In PRJ_Syuuan.CLS_Syuuan.教科書単元(P_FX, P_CL, N_NEN).OrderBy(Function(x) x.SubjectSeqNo).ThenBy(Function(x) x.HyojiJun)
-            単元追加(P_TCN, P_FX, T)
-        Next
+        表示順に追加(P_TCN, P_FX, PRJ_Syuuan.CLS_Syuuan.教科書単元(P_FX, P_CL, N_NEN))
         Me.DialogResult = DialogResult.OK
+    End Sub
+
+    '科目連番・表示順(同じなら元の順)に並べて単元追加する
+    Friend Shared Sub 表示順に追加(TCN As TCN, FX As ComTangen.FX, L As IEnumerable(Of TC_KYOUKASHO_TANGEN))
+        Dim LST As New List(Of TC_KYOUKASHO_TANGEN)
+        For Each T As TC_KYOUKASHO_TANGEN In L
+            Dim i As Integer = LST.Count
+            While i > 0 AndAlso (LST(i - 1).SubjectSeqNo > T.SubjectSeqNo OrElse (LST(i - 1).SubjectSeqNo = T.SubjectSeqNo AndAlso LST(i - 1).HyojiJun > T.HyojiJun))
+                i -= 1
+            End While
+            LST.Insert(i, T)
+        Next
+        For Each T As TC_KYOUKASHO_TANGEN In LST
+            単元追加(TCN, FX, T)
+        Next
     End Sub
 
     '学年 N_NEN の単元と分類・道徳を消す
@@ -57,11 +70,15 @@ Public Class F_InitTangen
         T.Nendo = clsGlobal.G_Nendo
         TCN.L_TC_KYOUKASHO_TANGEN.Add(T)
         If T.JisakuFlg = 1 Then Exit Sub
-        For Each B In FX.L_BUNRUI.Where(Function(x) x.Nen = T.Nen AndAlso x.KyoukashoTangenCd = T.KyoukashoTangenCd)
-            TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.Add(New TC_KYOKASHO_BUNRUI_KOMOKU With {.Nen = T.Nen, .KyoukashoTangenCd = T.KyoukashoTangenCd, .BunkatuNo = T.BunkatuNo, .BunruiId = B.BunruiId})
+        For Each B As TC_KYOKASHO_BUNRUI_KOMOKU In FX.L_BUNRUI
+            If B.Nen = T.Nen AndAlso B.KyoukashoTangenCd = T.KyoukashoTangenCd Then
+                TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.Add(New TC_KYOKASHO_BUNRUI_KOMOKU With {.Nen = T.Nen, .KyoukashoTangenCd = T.KyoukashoTangenCd, .BunkatuNo = T.BunkatuNo, .BunruiId = B.BunruiId})
+            End If
         Next
-        For Each D In FX.L_DOTOKU.Where(Function(x) x.Nen = T.Nen AndAlso x.KyoukashoTangenCd = T.KyoukashoTangenCd)
-            TCN.L_TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU.Add(New TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU With {.Nen = T.Nen, .KyoukashoTangenCd = T.KyoukashoTangenCd, .BunkatuNo = T.BunkatuNo, .DotokuId = D.DotokuId})
+        For Each D As TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU In FX.L_DOTOKU
+            If D.Nen = T.Nen AndAlso D.KyoukashoTangenCd = T.KyoukashoTangenCd Then
+                TCN.L_TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU.Add(New TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU With {.Nen = T.Nen, .KyoukashoTangenCd = T.KyoukashoTangenCd, .BunkatuNo = T.BunkatuNo, .DotokuId = D.DotokuId})
+            End If
         Next
     End Sub
 

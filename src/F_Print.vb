@@ -83,8 +83,17 @@ Public Class F_Print
             _rdbColor(.色付け種類).Checked = True
             SetColorItems()
             Dim ID() As Integer = {.色付け1, .色付け2, .色付け3, .色付け4}
+            Dim LST As List(Of NenkanSidoComboItem) = ColorItems(.色付け種類 = 0)
             For i As Integer = 0 To 3
-                _cmbColor(i).SelectedIndex = Math.Max(0, ColorItems(.色付け種類 = 0).FindIndex(Function(c) c.ID = ID(i)) + 1)
+                '一致する項目を選ぶ(先頭の空白の分 +1、無ければ空白)
+                Dim intIndex As Integer = 0
+                For j As Integer = 0 To LST.Count - 1
+                    If LST(j).ID = ID(i) Then
+                        intIndex = j + 1
+                        Exit For
+                    End If
+                Next
+                _cmbColor(i).SelectedIndex = intIndex
             Next
             _cmbPattern.SelectedIndex = .色付けパターン
         End With
@@ -168,8 +177,17 @@ Public Class F_Print
 
     '色付け項目：分類項目、または学年の道徳内容項目
     Private Function ColorItems(blnBunrui As Boolean) As List(Of NenkanSidoComboItem)
-        If blnBunrui Then Return P_TCN.L_TC_BUNRUI_KOMOKU.Select(Function(b) New NenkanSidoComboItem With {.ID = b.BunruiId, .Name = b.BunruiNm, .Bunrui = True}).ToList()
-        Return P_TCN.L_TC_DOTOKU_NAIYO_KOMOKU.FindListByNen(N_NEN).Select(Function(d) New NenkanSidoComboItem With {.ID = d.DotokuId, .Name = d.Nerai & " " & d.Name, .Bunrui = False}).ToList()
+        Dim LST As New List(Of NenkanSidoComboItem)
+        If blnBunrui Then
+            For Each b As TC_BUNRUI_KOMOKU In P_TCN.L_TC_BUNRUI_KOMOKU
+                LST.Add(New NenkanSidoComboItem With {.ID = b.BunruiId, .Name = b.BunruiNm, .Bunrui = True})
+            Next
+            Return LST
+        End If
+        For Each d As TC_DOTOKU_NAIYO_KOMOKU In P_TCN.L_TC_DOTOKU_NAIYO_KOMOKU.FindListByNen(N_NEN)
+            LST.Add(New NenkanSidoComboItem With {.ID = d.DotokuId, .Name = d.Nerai & " " & d.Name, .Bunrui = False})
+        Next
+        Return LST
     End Function
 
     Private Function TitleText() As String
@@ -179,8 +197,20 @@ Public Class F_Print
     '科目(道徳を先頭に)、blnYotei なら行事予定を最初に
     Private Shared Function 科目一覧(blnYotei As Boolean) As LIST_KAMOKU
         Dim L As New LIST_KAMOKU
-        L.AddRange(N_KAMOKU.Where(Function(k) k.SeqNo = 0 AndAlso blnYotei))
-        L.AddRange(N_KAMOKU.Where(Function(k) k.SeqNo <> 0).OrderBy(Function(k) If(k.SubjectCd = 11, 0, 1)))
+        '行事予定、道徳(SubjectCd 11)、他の科目の順(それぞれ元の順)
+        Dim DOTOKU As New List(Of WK_KAMOKU)
+        Dim OTHER As New List(Of WK_KAMOKU)
+        For Each KMK As WK_KAMOKU In N_KAMOKU
+            If KMK.SeqNo = 0 Then
+                If blnYotei Then L.Add(KMK)
+            ElseIf KMK.SubjectCd = 11 Then
+                DOTOKU.Add(KMK)
+            Else
+                OTHER.Add(KMK)
+            End If
+        Next
+        L.AddRange(DOTOKU)
+        L.AddRange(OTHER)
         Return L
     End Function
 
@@ -259,11 +289,16 @@ Public Class F_Print
             t.ShrinkToFit = True
         Next
         Select Case P_印刷情報.印刷形式
-            Case 0 : PrintPanel(rpt)
-            Case 1 : Print月縦(rpt)
-            Case 2 : Print月横(rpt)
-            Case 3 : Print時系列(rpt)
-            Case 4 : Print内容項目別(rpt)
+            Case 0
+                PrintPanel(rpt)
+            Case 1
+                Print月縦(rpt)
+            Case 2
+                Print月横(rpt)
+            Case 3
+                Print時系列(rpt)
+            Case 4
+                Print内容項目別(rpt)
         End Select
         Return rpt
     End Function
@@ -272,17 +307,26 @@ Public Class F_Print
     '月の境で分けてページに合わせる
     Private Sub PrintPanel(rpt As SectionReport)
         Dim K As LIST_KAMOKU = N_KAMOKU
-        Dim W As Integer = Math.Max(N_MONTH.P_IMAGE.Width, K.Max(Function(x) x.RightPosition(True)))
+        Dim W As Integer = N_MONTH.P_IMAGE.Width
+        For Each KMK As WK_KAMOKU In K
+            W = Math.Max(W, KMK.RightPosition(True))
+        Next
         Dim H As Integer = C_月高さ + K.P_IMAGE1.Height
         Dim img As New Bitmap(W, H)
         Using g As Graphics = Graphics.FromImage(img)
             g.Clear(Color.White)
             g.DrawImage(N_MONTH.P_IMAGE, 0, 0, N_MONTH.P_IMAGE.Width, C_月高さ)
-            For Each T As WK_TANGEN In K.SelectMany(Function(x) x.TANGEN)
-                Dim F() As Boolean = Enumerable.Range(0, 4).Select(Function(i) i < P_色付け情報.Count AndAlso If(P_色付け情報(i).Bunrui, T.Bunrii, T.Dotoku).Contains(P_色付け情報(i).ID)).ToArray()
-                If F.Contains(True) AndAlso T.Box.Width > 0 Then
-                    g.DrawImage(PrintColorImage(T.Box.Width, T.Box.Height, True, F(0), F(1), F(2), F(3)), T.Box.X, C_月高さ + T.Box.Y, T.Box.Width, T.Box.Height)
-                End If
+            For Each KMK As WK_KAMOKU In K
+                For Each T As WK_TANGEN In KMK.TANGEN
+                    '色1～4の項目を持つか
+                    Dim F(3) As Boolean
+                    For i As Integer = 0 To 3
+                        F(i) = i < P_色付け情報.Count AndAlso If(P_色付け情報(i).Bunrui, T.Bunrii, T.Dotoku).Contains(P_色付け情報(i).ID)
+                    Next
+                    If F.Contains(True) AndAlso T.Box.Width > 0 Then
+                        g.DrawImage(PrintColorImage(T.Box.Width, T.Box.Height, True, F(0), F(1), F(2), F(3)), T.Box.X, C_月高さ + T.Box.Y, T.Box.Width, T.Box.Height)
+                    End If
+                Next
             Next
             '単元の画像は白を透かして色の上に重ねる
             Dim ia As New Imaging.ImageAttributes
@@ -292,18 +336,36 @@ Public Class F_Print
 
         Dim sec As New Section With {.Height = P_印刷範囲高さ - H0}
         Dim AH As Single = sec.Height - 0.1F
-        Dim SC As Func(Of Integer, Single) = Function(d) Math.Min(P_印刷範囲幅 / (W / d + C_科目幅), (AH - (d - 1) * 0.1F) / (H * d))
-        Dim N As Integer = Enumerable.Range(1, 4).OrderByDescending(SC).First()
+        '縮尺が最も大きくなる段数(1～4、同じなら少ない方)
+        Dim N As Integer = 1
+        Dim SC As Single = 0
+        For d As Integer = 1 To 4
+            Dim S As Single = Math.Min(P_印刷範囲幅 / (W / d + C_科目幅), (AH - (d - 1) * 0.1F) / (H * d))
+            If d = 1 OrElse S > SC Then
+                N = d
+                SC = S
+            End If
+        Next
         Dim X0 As Integer = 0
         For i As Integer = 1 To N
-            Dim X1 As Integer = If(i = N, W, N_MONTH.Values.Select(Function(m) m.X + m.W).OrderBy(Function(x) Math.Abs(x - W * i / N)).First())
+            '段の右端：最後の段は全体の右端、他は均等割りの位置に最も近い月の境(同じなら先の月)
+            Dim X1 As Integer = W
+            If i <> N Then
+                Dim dblMin As Double = Double.MaxValue
+                For Each M As WK_MONTH In N_MONTH.Values
+                    If Math.Abs(M.X + M.W - W * i / N) < dblMin Then
+                        X1 = M.X + M.W
+                        dblMin = Math.Abs(X1 - W * i / N)
+                    End If
+                Next
+            End If
             Dim strip As New Bitmap(C_科目幅 + X1 - X0, H)
             Using g As Graphics = Graphics.FromImage(strip)
                 g.Clear(Color.White)
                 g.DrawImage(K.P_IMAGE1, 0, C_月高さ, C_科目幅, K.P_IMAGE1.Height)
                 g.DrawImage(img, New Rectangle(C_科目幅, 0, X1 - X0, H), New Rectangle(X0, 0, X1 - X0, H), GraphicsUnit.Pixel)
             End Using
-            sec.Controls.Add(New Picture With {.Image = strip, .Top = (i - 1) * (H * SC(N) + 0.1F), .Width = strip.Width * SC(N), .Height = H * SC(N)})
+            sec.Controls.Add(New Picture With {.Image = strip, .Top = (i - 1) * (H * SC + 0.1F), .Width = strip.Width * SC, .Height = H * SC})
             X0 = X1
         Next
         rpt.PrintSection(sec)
@@ -325,7 +387,9 @@ Public Class F_Print
         Dim T2 As TextBox = Cell(sec.Controls, "", K.PrintX3, 0, P_月別単元配当表合計幅, 0)
         For Each M As Integer In MONTHS
             N_MONTH(M).PrintH = K.GetDataCount(M) * P_LineHeight
-            HD.Height = N_MONTH(M).PrintH : T1.Height = HD.Height : T2.Height = HD.Height
+            HD.Height = N_MONTH(M).PrintH
+            T1.Height = HD.Height
+            T2.Height = HD.Height
             Dim TOT() As Object = K.TangenTotalJisuu(P_CL, M)
             T1.Text = Fmt(TOT(0))
             T2.Text = Fmt(TOT(1))
@@ -369,9 +433,16 @@ Public Class F_Print
             ' 行数は月別単元配当表と同じ(合計出力なら最終行が合計)
             N = If(P_合計出力 AndAlso KMK.SeqNo <> 0, If(N <= 2, 3, N + 1), Math.Max(N, 3))
             KMK.PrintH = N * P_LineHeight
-            HD.Height = KMK.PrintH : T1.Height = HD.Height : T2.Height = HD.Height : L3.Y2 = HD.Height
+            HD.Height = KMK.PrintH
+            T1.Height = HD.Height
+            T2.Height = HD.Height
+            L3.Y2 = HD.Height
             L3.Visible = KMK.SeqNo <> 0
-            T1.Text = If(KMK.SeqNo = 0, "", Fmt(MONTHS.Sum(Function(m) KMK.TangenJisuu(m))))
+            Dim intJisuu As Integer = 0
+            For Each M As Integer In MONTHS
+                intJisuu += KMK.TangenJisuu(M)
+            Next
+            T1.Text = If(KMK.SeqNo = 0, "", Fmt(intJisuu))
             T2.Text = If(KMK.SeqNo = 0, "", Fmt(KMK.HyojunJisuu))
             sec.Height = DIC.Print(KMK, MONTHS, HD)
             rpt.PrintSection(sec)
@@ -427,7 +498,12 @@ Public Class F_Print
     '道徳内容項目別：行が学年の道徳内容項目、列が科目(道徳が先頭)。各欄はその項目の単元
     Private Sub Print内容項目別(rpt As SectionReport)
         Dim K As LIST_KAMOKU = 科目一覧(False)
-        P_道徳内容項目別科目幅 = (P_印刷範囲幅 - P_道徳内容項目別項目幅 - K.Where(Function(x) x.SubjectCd = 11).Count() * P_２重線間隔) / K.Count
+        '道徳の科目の後ろには２重線の間隔を開ける
+        Dim intDotoku As Integer = 0
+        For Each KMK As WK_KAMOKU In K
+            If KMK.SubjectCd = 11 Then intDotoku += 1
+        Next
+        P_道徳内容項目別科目幅 = (P_印刷範囲幅 - P_道徳内容項目別項目幅 - intDotoku * P_２重線間隔) / K.Count
         K.SetPrintPosition()
         Dim HH As Single = P_道徳内容項目別科目高さ + P_道徳内容項目別準拠高さ * 2
         K.Print(rpt.PageHeader.Controls, P_CL, H0)
@@ -475,7 +551,11 @@ Public Class F_Print
             Next
         Else
             Dim K As LIST_KAMOKU = N_KAMOKU
-            Dim N As Integer = K.Where(Function(x) x.SeqNo <> 0).Count()
+            '行事予定以外の科目数
+            Dim N As Integer = 0
+            For Each KMK As WK_KAMOKU In K
+                If KMK.SeqNo <> 0 Then N += 1
+            Next
             E_DotokuWidth = If(P_道徳印刷, 5, 0.5F)
             E_JisuuWidth = 3
             E_ColWidth = 6

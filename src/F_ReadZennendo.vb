@@ -39,10 +39,12 @@ Public Class F_ReadZennendo
     ''' OK：前年度(G_Nendo - 1)の学年 N_NEN の単元を読む。無ければ知らせて何もしない
     ''' </summary>
     Private Sub btnOK_Click() Handles btnOK.Click
-        Dim LST As List(Of TC_KYOUKASHO_TANGEN)
+        Dim LST As New List(Of TC_KYOUKASHO_TANGEN)
         G_DB.Connect()
         Try
-            LST = P_TCN.L_TC_KYOUKASHO_TANGEN.SelectNendo(G_DB, clsGlobal.G_Nendo - 1).FindAll(Function(x) x.Nen = N_NEN)
+            For Each T As TC_KYOUKASHO_TANGEN In P_TCN.L_TC_KYOUKASHO_TANGEN.SelectNendo(G_DB, clsGlobal.G_Nendo - 1)
+                If T.Nen = N_NEN Then LST.Add(T)
+            Next
         Finally
             G_DB.DisConnect(True)
         End Try
@@ -54,9 +56,7 @@ Public Class F_ReadZennendo
         End If
 
         F_InitTangen.単元消去(P_TCN)
-        For Each T In LST.OrderBy(Function(x) x.SubjectSeqNo).ThenBy(Function(x) x.HyojiJun)
-            F_InitTangen.単元追加(P_TCN, P_FX, T)
-        Next
+        F_InitTangen.表示順に追加(P_TCN, P_FX, LST)
         Me.DialogResult = DialogResult.OK
     End Sub
 

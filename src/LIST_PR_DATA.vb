@@ -92,7 +92,12 @@ Public Class LIST_PR_DATA
                 .TangenNm.Text = T.TangenNm
                 .TangenNm.ForeColor = Color.Black
                 .TangenNm.Visible = True
-                .Jisuu.Text = T.JISU.Where(Function(j) j.MONTH = intMonth AndAlso Not j.OverFlow).Count().ToString()
+                'この月の時数(年度末を越えた枠は除く)
+                Dim intJisuu As Integer = 0
+                For Each J As WK_JISUU In T.JISU
+                    If J.MONTH = intMonth AndAlso Not J.OverFlow Then intJisuu += 1
+                Next
+                .Jisuu.Text = intJisuu.ToString()
                 .Jisuu.Visible = True
                 .Bunrui.BackColor = ColorOf(T)
                 .Bunrui.Visible = _Color AndAlso .Bunrui.BackColor <> Color.Empty

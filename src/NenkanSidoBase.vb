@@ -278,7 +278,11 @@ Public Class NenkanSidoBase
 
     '指定位置(内容座標)の単元
     Private Function TangenAt(ByVal cp As Point) As WK_TANGEN
-        Return N_KAMOKU.Select(Function(k) k.TangenAt(cp)).FirstOrDefault(Function(t) t IsNot Nothing)
+        For Each KMK As WK_KAMOKU In N_KAMOKU
+            Dim T As WK_TANGEN = KMK.TangenAt(cp)
+            If T IsNot Nothing Then Return T
+        Next
+        Return Nothing
     End Function
 
     '移動マーク(単元の左端/右端)
@@ -365,13 +369,6 @@ Public Class NenkanSidoBase
         TTP.Reset()
         TTP.Visible = False
     End Sub
-
-    'Delete キーで選択中の単元を削除
-    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, keyData As Keys) As Boolean
-        If keyData <> Keys.Delete OrElse _SelTAN Is Nothing Then Return MyBase.ProcessCmdKey(msg, keyData)
-        DeleteAsk(_SelTAN)
-        Return True
-    End Function
 #End Region
 
 #Region "単元の編集"

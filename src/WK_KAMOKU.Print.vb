@@ -33,14 +33,22 @@ Partial Public Class WK_KAMOKU
     '機能：道徳の内容項目に結び付いた単元(改行区切り)
     '***************************************************************************
     Public Function TangenText(intDotokuId As Integer) As String
-        Return String.Join(vbCrLf, TANGEN.Where(Function(t) t.Dotoku.Contains(intDotokuId)).Select(Function(t) t.TangenNm))
+        Dim LST As New List(Of String)
+        For Each T As WK_TANGEN In TANGEN
+            If T.Dotoku.Contains(intDotokuId) Then LST.Add(T.TangenNm)
+        Next
+        Return String.Join(vbCrLf, LST)
     End Function
 
     '***************************************************************************
     '機能：月の単元のうち道徳の内容項目を持つもの「単元名（A(1) B(2)）」(改行区切り)
     '***************************************************************************
     Public Function TangenDotokuText(intMonth As Integer) As String
-        Return String.Join(vbCrLf, TangenInMonth(intMonth).Where(Function(t) t.Dotoku.Count > 0).Select(Function(t) t.TangenNm & "（" & DotokuText(t) & "）"))
+        Dim LST As New List(Of String)
+        For Each T As WK_TANGEN In TangenInMonth(intMonth)
+            If T.Dotoku.Count > 0 Then LST.Add(T.TangenNm & "（" & DotokuText(T) & "）")
+        Next
+        Return String.Join(vbCrLf, LST)
     End Function
 
     '***************************************************************************
@@ -48,7 +56,11 @@ Partial Public Class WK_KAMOKU
     '***************************************************************************
     Public Function DotokuText(T As WK_TANGEN) As String
         Dim LST As List(Of TC_DOTOKU_NAIYO_KOMOKU) = clsGlobal.C_TCN.L_TC_DOTOKU_NAIYO_KOMOKU.FindListByNen(N_NEN)
-        Return String.Join(" ", LST.Where(Function(d) T.Dotoku.Contains(d.DotokuId)).Select(Function(d) d.Nerai))
+        Dim NERAI As New List(Of String)
+        For Each D As TC_DOTOKU_NAIYO_KOMOKU In LST
+            If T.Dotoku.Contains(D.DotokuId) Then NERAI.Add(D.Nerai)
+        Next
+        Return String.Join(" ", NERAI)
     End Function
 #End Region
 
@@ -92,7 +104,12 @@ Partial Public Class WK_KAMOKU
                     For i As Integer = 0 To LST.Count - 1
                         If blnDotoku Then .SetValue(R + i, C, False, True, DotokuText(LST(i)))
                         .SetValue(R + i, C + 1, False, True, LST(i).TangenNm)
-                        .SetValue(R + i, C + 2, False, False, LST(i).JISU.Where(Function(j) j.MONTH = intMonth AndAlso Not j.OverFlow).Count().ToString())
+                        'この月の時数(年度末を越えた枠は除く)
+                        Dim intJisuu As Integer = 0
+                        For Each J As WK_JISUU In LST(i).JISU
+                            If J.MONTH = intMonth AndAlso Not J.OverFlow Then intJisuu += 1
+                        Next
+                        .SetValue(R + i, C + 2, False, False, intJisuu.ToString())
                         For k As Integer = 0 To 2
                             .FontSize(R + i, C + k) = E_月縦データフォントサイズ
                         Next

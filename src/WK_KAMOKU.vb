@@ -73,27 +73,50 @@ Partial Public Class WK_KAMOKU
 
     '分割元の単元
     Public Function Find(T As WK_TANGEN) As WK_TANGEN
-        Return TANGEN.Find(Function(x) x.KYO.KyoukashoTangenCd = T.KYO.KyoukashoTangenCd AndAlso x.KYO.BunkatuNo = 0)
+        For Each X As WK_TANGEN In TANGEN
+            If X.KYO.KyoukashoTangenCd = T.KYO.KyoukashoTangenCd AndAlso X.KYO.BunkatuNo = 0 Then Return X
+        Next
+        Return Nothing
     End Function
 
     '指定位置の単元
     Public Function TangenAt(p As Point) As WK_TANGEN
-        Return TANGEN.Find(Function(x) x.Box.Contains(p))
+        For Each X As WK_TANGEN In TANGEN
+            If X.Box.Contains(p) Then Return X
+        Next
+        Return Nothing
     End Function
 
     '指定月に掛かる単元
     Public Function TangenInMonth(intMonth As Integer) As List(Of WK_TANGEN)
-        Return TANGEN.FindAll(Function(t) t.JISU.Exists(Function(j) j.MONTH = intMonth AndAlso Not j.OverFlow))
+        Dim LST As New List(Of WK_TANGEN)
+        For Each T As WK_TANGEN In TANGEN
+            'その月(年度末を越えた枠は除く)の時数枠を使うか
+            For Each J As WK_JISUU In T.JISU
+                If J.MONTH = intMonth AndAlso Not J.OverFlow Then
+                    LST.Add(T)
+                    Exit For
+                End If
+            Next
+        Next
+        Return LST
     End Function
 
     '指定月の単元時数(実時数)
     Public Function TangenJisuu(intMonth As Integer) As Integer
-        Return JISU.Where(Function(j) j.TAN IsNot Nothing AndAlso j.MONTH = intMonth AndAlso Not j.OverFlow).Count
+        Dim N As Integer = 0
+        For Each J As WK_JISUU In JISU
+            If J.TAN IsNot Nothing AndAlso J.MONTH = intMonth AndAlso Not J.OverFlow Then N += 1
+        Next
+        Return N
     End Function
 
     '単元が年度末を越えているか
     Public Function HaveOverFlow() As Boolean
-        Return JISU.Exists(Function(j) j.OverFlow AndAlso j.TAN IsNot Nothing)
+        For Each J As WK_JISUU In JISU
+            If J.OverFlow AndAlso J.TAN IsNot Nothing Then Return True
+        Next
+        Return False
     End Function
 
     '右端(True:単元まで、False:追加ボタンまで)
@@ -106,13 +129,18 @@ Partial Public Class WK_KAMOKU
 
     '分類項目を持つ単元があるか
     Public Function HaveBunrui(intId As Integer) As Boolean
-        Return TANGEN.Concat(REMOVED).Any(Function(t) t.Bunrii.Contains(intId))
+        For Each T As WK_TANGEN In TANGEN.Concat(REMOVED)
+            If T.Bunrii.Contains(intId) Then Return True
+        Next
+        Return False
     End Function
 
     '分類項目の解除
     Public Sub UnsetBunrui(intId As Integer)
         For Each T As WK_TANGEN In TANGEN.Concat(REMOVED)
-            T.Bunrii.RemoveAll(Function(x) x = intId)
+            For i As Integer = T.Bunrii.Count - 1 To 0 Step -1
+                If T.Bunrii(i) = intId Then T.Bunrii.RemoveAt(i)
+            Next
         Next
     End Sub
 #End Region
@@ -191,13 +219,20 @@ Partial Public Class WK_KAMOKU
         Dim LST As LIST_TC_KYOUKASHO_TANGEN = TCN.L_TC_KYOUKASHO_TANGEN
 
         '今の行(とその分類・道徳)を取り除く
-        Dim OLD As List(Of TC_KYOUKASHO_TANGEN) = LST.FindAll(Function(d) d.Nen = N_NEN AndAlso d.SubjectSeqNo = SEQ)
+        Dim OLD As New List(Of TC_KYOUKASHO_TANGEN)
+        For Each D As TC_KYOUKASHO_TANGEN In LST
+            If D.Nen = N_NEN AndAlso D.SubjectSeqNo = SEQ Then OLD.Add(D)
+        Next
         Dim POS As Integer = If(OLD.Count > 0, LST.IndexOf(OLD(0)), LST.Count)
         Dim KEYS As New List(Of TC_KYOUKASHO_TANGEN)(OLD)
-        KEYS.AddRange(TANGEN.Concat(REMOVED).Select(Function(t) t.KYO))
-        LST.RemoveAll(Function(d) OLD.Contains(d))
-        TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.RemoveAll(Function(b) b.Nen = N_NEN AndAlso KEYS.Exists(Function(k) k.KyoukashoTangenCd = b.KyoukashoTangenCd AndAlso k.BunkatuNo = b.BunkatuNo))
-        TCN.L_TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU.RemoveAll(Function(b) b.Nen = N_NEN AndAlso KEYS.Exists(Function(k) k.KyoukashoTangenCd = b.KyoukashoTangenCd AndAlso k.BunkatuNo = b.BunkatuNo))
+        For Each T As WK_TANGEN In TANGEN.Concat(REMOVED)
+            KEYS.Add(T.KYO)
+        Next
+        For i As Integer = LST.Count - 1 To 0 Step -1
+            If OLD.Contains(LST(i)) Then LST.RemoveAt(i)
+        Next
+        結び付き消去(TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU, KEYS)
+        結び付き消去(TCN.L_TC_KYOKASHO_DOTOKU_NAIYO_KOMOKU, KEYS)
 
         '単元(表示順)、削除された単元の順に書き込む
         Dim NEW_ROWS As New List(Of TC_KYOUKASHO_TANGEN)
@@ -224,6 +259,20 @@ Partial Public Class WK_KAMOKU
             NEW_ROWS.Add(T.KYO)
         Next
         LST.InsertRange(POS, NEW_ROWS)
+    End Sub
+
+    '学年 N_NEN の KEYS の単元との結び付き(分類・道徳)を取り除く
+    Private Shared Sub 結び付き消去(L As IList, KEYS As List(Of TC_KYOUKASHO_TANGEN))
+        For i As Integer = L.Count - 1 To 0 Step -1
+            Dim B As Object = L(i)
+            If B.Nen <> N_NEN Then Continue For
+            For Each K As TC_KYOUKASHO_TANGEN In KEYS
+                If K.KyoukashoTangenCd = B.KyoukashoTangenCd AndAlso K.BunkatuNo = B.BunkatuNo Then
+                    L.RemoveAt(i)
+                    Exit For
+                End If
+            Next
+        Next
     End Sub
 #End Region
 

@@ -20,6 +20,10 @@ Partial Public Class DIC_MONTH
     '機能：印刷・出力する月(授業日数のある月、C_授業日数ゼロ月なら全月)
     '***************************************************************************
     Public Function PrintMonths() As List(Of Integer)
-        Return Keys.Where(Function(m) C_授業日数ゼロ月 OrElse Me(m).DAYS <> 0).ToList()
+        Dim LST As New List(Of Integer)
+        For Each intMonth As Integer In Keys
+            If C_授業日数ゼロ月 OrElse Me(intMonth).DAYS <> 0 Then LST.Add(intMonth)
+        Next
+        Return LST
     End Function
 End Class

@@ -18,7 +18,11 @@ Partial Public Class WK_YOTEI
     '月の行事予定(改行区切り)
     Public ReadOnly Property Yotei As String
         Get
-            Return String.Join(vbCrLf, Me.Select(Function(v) v.Yotei))
+            Dim LST As New List(Of String)
+            For Each V As WK_YOTEI_ITEM In Me
+                LST.Add(V.Yotei)
+            Next
+            Return String.Join(vbCrLf, LST)
         End Get
     End Property
 

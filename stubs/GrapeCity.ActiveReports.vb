@@ -2,7 +2,6 @@
 ' stacks sections on A3 landscape pages (sizes in inches), snapshots their visible controls, draws them
 ' with System.Drawing, shows the pages in a print preview and saves them as PNG.
 Imports System.Drawing.Drawing2D
-Imports System.Drawing.Printing
 
 Namespace GrapeCity.ActiveReports.Document.Section
     Public Enum TextAlignment
@@ -275,28 +274,12 @@ Namespace GrapeCity.ActiveReports
             Return files
         End Function
 
-        ''' <summary>ページを PrintDocument で印刷する</summary>
-        Public Sub Print()
-            Dim page As Integer = 0
-            Using doc As New PrintDocument
-                doc.DocumentName = Title
-                doc.DefaultPageSettings.Landscape = True
-                doc.DefaultPageSettings.PaperSize = New PaperSize("A3", CInt(297 / 25.4 * 100), CInt(420 / 25.4 * 100))
-                AddHandler doc.PrintPage, Sub(s, e)
-                                              DrawPage(e.Graphics, page)
-                                              page += 1
-                                              e.HasMorePages = page < Pages.Count
-                                          End Sub
-                doc.Print()
-            End Using
-        End Sub
-
         ''' <summary>
-        ''' 印刷プレビュー：ページの画像を表示し、ページ送り・拡大縮小・印刷・PNG保存ができる
+        ''' 印刷プレビュー：ページの画像を表示し、ページ送り・PNG保存ができる
         ''' （Mono の PrintPreviewDialog はプリンターが無いと開けないので自前の画面）
         ''' </summary>
         Public Sub ShowPreview(owner As IWin32Window)
-            Dim page As Integer = 0, zoom As Single = 1
+            Dim page As Integer = 0
             Using frm As New Form With {.Text = Title, .StartPosition = FormStartPosition.Manual, .Bounds = Screen.PrimaryScreen.WorkingArea, .ShowInTaskbar = False}
                 Dim pnl As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = Color.Gray}
                 Dim pic As New PictureBox With {.SizeMode = PictureBoxSizeMode.AutoSize, .Location = New Point(10, 10)}
@@ -304,7 +287,7 @@ Namespace GrapeCity.ActiveReports
                 Dim lbl As New Label With {.AutoSize = True, .Margin = New Padding(8, 9, 8, 0)}
                 Dim show As Action = Sub()
                                          If pic.Image IsNot Nothing Then pic.Image.Dispose()
-                                         pic.Image = RenderPage(page, 80 * zoom)
+                                         pic.Image = RenderPage(page, 80)
                                          lbl.Text = (page + 1) & " / " & Pages.Count & " ページ"
                                      End Sub
                 Dim btn As Action(Of String, Action) = Sub(caption, act)
@@ -315,13 +298,6 @@ Namespace GrapeCity.ActiveReports
                                                                                End Sub
                                                            bar.Controls.Add(b)
                                                        End Sub
-                btn("印刷", Sub()
-                              Try
-                                  Print()
-                              Catch ex As Exception
-                                  MessageBox.Show(frm, ex.Message, Title)
-                              End Try
-                          End Sub)
                 btn("PNG保存", Sub()
                                  Using dlg As New SaveFileDialog With {.Filter = "PNG|*.png", .FileName = Title & ".png"}
                                      If dlg.ShowDialog(frm) = DialogResult.OK Then SavePng(dlg.FileName)
@@ -329,8 +305,6 @@ Namespace GrapeCity.ActiveReports
                              End Sub)
                 btn("＜", Sub() page = Math.Max(page - 1, 0))
                 btn("＞", Sub() page = Math.Min(page + 1, Pages.Count - 1))
-                btn("拡大", Sub() zoom = Math.Min(zoom * 1.25F, 3))
-                btn("縮小", Sub() zoom = Math.Max(zoom / 1.25F, 0.3F))
                 btn("閉じる", Sub() frm.Close())
                 bar.Controls.Add(lbl)
                 pnl.Controls.Add(pic)

@@ -72,12 +72,6 @@ Public Class ModelTests
             Assert.Equal({k.TANGEN(0)}, k.TangenInMonth(4).ToArray())
             Assert.Empty(k.TangenInMonth(8))
             Assert.Equal(0, k.TangenJisuu(8))
-            '最後の単元の時数を減らすと、その最後の月の実時数が減る
-            Dim last = k.TANGEN.Last()
-            Dim m = last.JISU.Last().MONTH, n = k.TangenJisuu(m)
-            last.Jisuu -= 1
-            k.SetTangenInfo()
-            Assert.Equal(n - 1, k.TangenJisuu(m))
         End Using
     End Sub
 

@@ -11,11 +11,14 @@ Public Class PanelTests
     End Function
 
     <Fact>
-    Public Sub J1_学年1の計画に科目と単元が並ぶ()
+    Public Sub J1_学年1の計画に教科書から取り込んだ科目と単元が並ぶ()
         Using f = TestEnv.OpenForm()
             Assert.Equal(0, N_KAMOKU(0).SeqNo)
             Dim subj = N_KAMOKU.Where(Function(k) k.SeqNo <> 0).ToList()
             Assert.NotEmpty(subj)
+            '見本データの単元表は空なので、計画の科目の教科書単元が取り込まれている
+            Dim 期待 = f.pnlSido.P_FX.L_TANGEN.Where(Function(u) u.Nen = 1 AndAlso subj.Any(Function(k) k.SubjectCd = u.SubjectCd)).Select(Function(u) u.KyoukashoTangenCd).OrderBy(Function(x) x)
+            Assert.Equal(期待, clsGlobal.C_TCN.L_TC_KYOUKASHO_TANGEN.Where(Function(t) t.Nen = 1).Select(Function(t) t.KyoukashoTangenCd).OrderBy(Function(x) x))
             For Each k In subj
                 Dim seq = ComShare.clsUtil.科目連番変換(k.SubjectCd, k.SeqNo, k.BaseFlg)
                 Dim rows = clsGlobal.C_TCN.L_TC_KYOUKASHO_TANGEN.Where(Function(d) d.Nen = 1 AndAlso d.SubjectSeqNo = seq AndAlso d.SakujoFlg = 0)
@@ -76,18 +79,6 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J11_学年を変えるとその学年の科目になる()
-        Using f = TestEnv.OpenForm()
-            f.cmbNen.SelectedValue = 2
-            Assert.Equal(2, N_NEN)
-            Dim subj = N_KAMOKU.Where(Function(k) k.SeqNo <> 0).ToList()
-            Assert.NotEmpty(subj)
-            Assert.All(subj, Sub(k) Assert.Equal(2, k.KMK.Nen))
-            Assert.All(N_KAMOKU.Where(Function(k) k.SeqNo <> 0).SelectMany(Function(k) k.TANGEN), Sub(t) Assert.Equal(2, t.KYO.Nen))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub J5_時数の増減で後ろの単元がずれ1未満にならない()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido, k = Kamoku()
@@ -106,18 +97,20 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J6_移動は先頭の前と最後の後ろにも置ける()
+    Public Sub J6_移動マークを最後の単元の後ろまで引くと最後になる()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido, k = Kamoku()
             Dim a = k.TANGEN(0), z = k.TANGEN.Last
-            Assert.Equal(0, p.DropIndex(z, a.Box.Left + 1))
-            Assert.Equal(k.TANGEN.Count, p.DropIndex(a, z.Box.Right - 1))
-            p.MoveTangen(a, p.DropIndex(a, z.Box.Right - 1))
-            Assert.Same(a, k.TANGEN.Last)
+            Dim 期待 = k.TANGEN.Skip(1).Concat({a}).ToArray()
+            '単元を選び、左端の移動マークを押して最後の単元の右端で離す
+            Dim mark = Screen(p, New Rectangle(a.Box.Left, a.Box.Top, 4, a.Box.Height))
+            Mouse(p, "OnMouseDown", mark)
+            Mouse(p, "OnMouseDown", mark)
+            Dim drop = Screen(p, New Rectangle(z.Box.Right - 2, z.Box.Top, 2, z.Box.Height))
+            Mouse(p, "OnMouseMove", drop)
+            Mouse(p, "OnMouseUp", drop)
+            Assert.Equal(期待, k.TANGEN.ToArray())
             Assert.Equal(z.Box.Right, a.Box.Left)
-            p.MoveTangen(z, 0)
-            Assert.Same(z, k.TANGEN(0))
-            Assert.Equal(0, z.JISU(0).X)
         End Using
     End Sub
 

@@ -44,7 +44,7 @@ Public Class SaveTests
     End Sub
 
     <Fact>
-    Public Sub J11_学年を変えると前の学年が保存される()
+    Public Sub J11_学年を変えると前の学年が保存されその学年の計画になる()
         Using f = TestEnv.OpenForm()
             Dim t = Kamoku().TANGEN(0)
             f.pnlSido.ChangeJisuu(t, 1)
@@ -52,6 +52,11 @@ Public Class SaveTests
             f.cmbNen.SelectedValue = 2
             Assert.Equal(2, N_NEN)
             Assert.Equal(j, ファイルの単元().Single(Function(d) d.Nen = 1 AndAlso d.KyoukashoTangenCd = cd AndAlso d.BunkatuNo = 0).Jisuu)
+            '計画は２年の科目と単元になる
+            Dim subj = N_KAMOKU.Where(Function(k) k.SeqNo <> 0).ToList()
+            Assert.NotEmpty(subj)
+            Assert.All(subj, Sub(k) Assert.Equal(2, k.KMK.Nen))
+            Assert.All(subj.SelectMany(Function(k) k.TANGEN), Sub(x) Assert.Equal(2, x.KYO.Nen))
             '戻すと編集が見える
             f.cmbNen.SelectedValue = 1
             Assert.Equal(j, Kamoku().TANGEN(0).Jisuu)

@@ -102,23 +102,4 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub J1_単元の無い学校には教科書の単元を取り込む()
-        TestEnv.Start()
-        Assert.Empty(C_TCN.L_TC_KYOUKASHO_TANGEN)
-        Using f As New F_NenkanSido
-            f.Show()
-            Application.DoEvents()
-            '計画の科目の教科書単元
-            Dim 期待 = f.pnlSido.P_FX.L_TANGEN.Where(Function(u) u.Nen = 1 AndAlso N_KAMOKU.Any(Function(k) k.SeqNo <> 0 AndAlso k.SubjectCd = u.SubjectCd)).
-                Select(Function(u) u.KyoukashoTangenCd).OrderBy(Function(x) x).ToList()
-            Assert.NotEmpty(期待)
-            Assert.Equal(期待, C_TCN.L_TC_KYOUKASHO_TANGEN.Where(Function(t) t.Nen = 1).Select(Function(t) t.KyoukashoTangenCd).OrderBy(Function(x) x))
-            Dim db As New ComLib.DB.clsDB
-            db.Connect(P_DataFile, True)
-            Assert.Equal(期待, db.Load(Of ComTeacher.TC_KYOUKASHO_TANGEN)("TC_KYOUKASHO_TANGEN").
-                Where(Function(t) t.Nendo = G_Nendo AndAlso t.Nen = 1).Select(Function(t) t.KyoukashoTangenCd).OrderBy(Function(x) x))
-        End Using
-    End Sub
-
 End Class

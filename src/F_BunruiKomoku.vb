@@ -1,4 +1,5 @@
 Imports ComShare.GL
+Imports ComDB.DBGlobal
 Imports ComTeacher
 
 ''' <summary>
@@ -66,7 +67,14 @@ Public Class F_BunruiKomoku
         Dim s As String = 名前()
         If s = "" Then Exit Sub
         ' 新しいID：保存済みの最大と編集中の最大の大きい方の次
-        Dim id As Integer = P_TCN.L_TC_BUNRUI_KOMOKU.NewId()
+        ' (保存前に消した分類のIDは、他の学年の結び付きがまだデータに残るので使わない)
+        G_DB.Connect()
+        Dim id As Integer
+        Try
+            id = P_TCN.L_TC_BUNRUI_KOMOKU.NewId(G_DB)
+        Finally
+            G_DB.DisConnect(True)
+        End Try
         For Each R As 行 In lstBunrui.Items
             id = Math.Max(id, R.KOMOKU.BunruiId + 1)
         Next

@@ -302,8 +302,10 @@ Namespace ComTeacher
             db.Delete("TC_KYOKASHO_BUNRUI_KOMOKU", Function(r) Not Exists(Function(b) b.BunruiId = CInt(r("BunruiId"))))
         End Sub
 
-        Public Function NewId() As Integer
-            Return Me.Select(Function(b) b.BunruiId).DefaultIfEmpty(0).Max + 1
+        ''' <summary>新しいID：手元とデータの両方で使われていないもの（データベースの採番と同じ）</summary>
+        Public Function NewId(db As clsDB) As Integer
+            Dim saved = db.Load(Of TC_BUNRUI_KOMOKU)("TC_BUNRUI_KOMOKU")
+            Return Me.Concat(saved).Select(Function(b) b.BunruiId).DefaultIfEmpty(0).Max + 1
         End Function
     End Class
 

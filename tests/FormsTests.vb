@@ -72,8 +72,8 @@ Public Class FormsTests
     <Fact>
     Public Sub カテゴリーの削除で全学年の単元から外れ空の名前は断られる()
         Dim f = TestEnv.OpenForm()
-        ' 他の学年の単元にも付いている分類
-        Dim B = C_TCN.L_TC_BUNRUI_KOMOKU.First(Function(x) N_KAMOKU.HaveBunrui(x.BunruiId) AndAlso
+        ' 他の学年の単元にも付いている分類(IDの一番大きいもの)
+        Dim B = C_TCN.L_TC_BUNRUI_KOMOKU.OrderBy(Function(x) x.BunruiId).Last(Function(x) N_KAMOKU.HaveBunrui(x.BunruiId) AndAlso
             C_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU.Exists(Function(l) l.Nen <> N_NEN AndAlso l.BunruiId = x.BunruiId))
         Dim 件数 = C_TCN.L_TC_BUNRUI_KOMOKU.Count
 
@@ -94,11 +94,21 @@ Public Class FormsTests
         Assert.False(N_KAMOKU.HaveBunrui(B.BunruiId))
         Assert.DoesNotContain(B, C_TCN.L_TC_BUNRUI_KOMOKU)
         Assert.DoesNotContain(C_TCN.L_TC_KYOKASHO_BUNRUI_KOMOKU, Function(x) x.BunruiId = B.BunruiId)
-        ' 閉じて保存すると、データファイルにもどの学年の結び付きも残らない
+        ' 保存の前に新しい分類を加える
+        Using dlg As New BunruiDlg With {.P_TCN = C_TCN}
+            dlg.Show()
+            dlg.txtName.Text = "Reading"
+            dlg.btnAdd.PerformClick()
+            Assert.Equal(DialogResult.OK, OK押下(dlg))
+        End Using
+        Dim 新 = C_TCN.L_TC_BUNRUI_KOMOKU.Last()
+        ' 閉じて保存すると、データファイルにもどの学年の結び付きも残らず、新しい分類はどの単元にも付かない
         f.btnClose.PerformClick()
         Dim db As New ComLib.DB.clsDB
         db.Connect(P_DataFile, True)
-        Assert.DoesNotContain(db.Load(Of ComTeacher.TC_KYOKASHO_BUNRUI_KOMOKU)("TC_KYOKASHO_BUNRUI_KOMOKU"), Function(x) x.BunruiId = B.BunruiId)
+        Dim 結び付き = db.Load(Of ComTeacher.TC_KYOKASHO_BUNRUI_KOMOKU)("TC_KYOKASHO_BUNRUI_KOMOKU")
+        Assert.DoesNotContain(結び付き, Function(x) x.BunruiId = B.BunruiId OrElse x.BunruiId = 新.BunruiId)
+        Assert.Contains(db.Load(Of ComTeacher.TC_BUNRUI_KOMOKU)("TC_BUNRUI_KOMOKU"), Function(x) x.BunruiId = 新.BunruiId AndAlso x.BunruiNm = "Reading")
     End Sub
 
 End Class

@@ -304,8 +304,11 @@ Namespace ComTeacher
 
         ''' <summary>新しいID：手元とデータの両方で使われていないもの（データベースの採番と同じ）</summary>
         Public Function NewId(db As clsDB) As Integer
-            Dim saved = db.Load(Of TC_BUNRUI_KOMOKU)("TC_BUNRUI_KOMOKU")
-            Return Me.Concat(saved).Select(Function(b) b.BunruiId).DefaultIfEmpty(0).Max + 1
+            Dim id As Integer = 0
+            For Each B As TC_BUNRUI_KOMOKU In Me.Concat(db.Load(Of TC_BUNRUI_KOMOKU)("TC_BUNRUI_KOMOKU"))
+                id = Math.Max(id, B.BunruiId)
+            Next
+            Return id + 1
         End Function
     End Class
 

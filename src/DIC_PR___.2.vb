@@ -187,10 +187,12 @@ Public Class DIC_PR_月横
             Ln.Y2 = DAT.PrintH
         Next
         ' The schedule row hides the PrintX3 edge and leaves the dotted dividers and horizontal
-        ' rules as they are; the Unvisible calls have already hidden the rules.
+        ' rules as they are; the Unvisible calls have already hidden the rules. A subject row
+        ' shows the edge again.
         If DAT.SeqNo = 0 Then
             _LineV(_LineV.Count - 2).Visible = False
         Else
+            _LineV(_LineV.Count - 2).Visible = True
             For Each Ln As Line In _LineD
                 Ln.Y2 = DAT.PrintH
                 ' With P_合計出力 set, the dotted divider stops one row short of the bottom.

@@ -77,11 +77,11 @@ Public Class F_NenkanSido
 #Region "処理"
 
     ''' <summary>
-    ''' Cleanup runs even when a handler has cancelled the close.
+    ''' Cleanup runs only when no handler has cancelled the close.
     ''' </summary>
     Protected Overrides Sub OnClosing(e As System.ComponentModel.CancelEventArgs)
         MyBase.OnClosing(e)
-        pnlSido.Cleanup()
+        If Not e.Cancel Then pnlSido.Cleanup()
     End Sub
 
     Private Sub btnZoomUp_Click() Handles btnZoomUp.Click
@@ -185,6 +185,7 @@ Public Class F_NenkanSido
             Call G_DB.Connect()
 
             pnlSido.Initialize(NenkanSidoBase.Enum初期化種類.起動時)
+            Call G_DB.DisConnect(True)
         End Using
         Me.Show()
     End Sub

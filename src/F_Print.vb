@@ -427,7 +427,6 @@ Public Class F_Print
         Dim HD As TextBox = Cell(sec.Controls, "", 0, 0, P_月横科目幅, 0)
         Dim T1 As TextBox = Cell(sec.Controls, "", N_MONTH.PrintX2, 0, P_月別単元配当表合計幅, 0)
         Dim T2 As TextBox = Cell(sec.Controls, "", N_MONTH.PrintX3, 0, P_月別単元配当表合計幅, 0)
-        Dim L3 As Line = ReportUnility.CreateLine(sec.Controls, N_MONTH.PrintX3, 0, N_MONTH.PrintX3, 0, LineStyle.Solid)
         For Each KMK As WK_KAMOKU In N_KAMOKU
             Dim N As Integer = KMK.GetMaxLines(MONTHS)
             ' 行数は月別単元配当表と同じ(合計出力なら最終行が合計)
@@ -436,8 +435,6 @@ Public Class F_Print
             HD.Height = KMK.PrintH
             T1.Height = HD.Height
             T2.Height = HD.Height
-            L3.Y2 = HD.Height
-            L3.Visible = KMK.SeqNo <> 0
             Dim intJisuu As Integer = 0
             For Each M As Integer In MONTHS
                 intJisuu += KMK.TangenJisuu(M)

@@ -745,7 +745,7 @@ Public Class LIST_KAMOKU
 
         Using _Gra As Graphics = Graphics.FromImage(P_IMAGE2)
             '白で塗りつぶす
-            _Gra.FillRectangle(New SolidBrush(Color.White), New Rectangle(0, 0, P_IMAGE2.Width, P_IMAGE1.Height))
+            _Gra.FillRectangle(Brushes.White, New Rectangle(0, 0, P_IMAGE2.Width, P_IMAGE1.Height))
 
             For Each KMK As WK_KAMOKU In Me
                 If KMK.SeqNo = 0 Then
@@ -821,11 +821,12 @@ Public Class LIST_KAMOKU
             ' The first pass paints a white line across the full image at every row bottom to
             ' wipe separators left by an earlier draw. The second pass then draws the visible
             ' separator only as far as needed.
-            g.DrawLine(New Pen(Color.White), 0, KMK.Box.Bottom - 1, P_IMAGE2.Width, KMK.Box.Bottom - 1)
+            g.DrawLine(Pens.White, 0, KMK.Box.Bottom - 1, P_IMAGE2.Width, KMK.Box.Bottom - 1)
 
         Next
 
         Dim X As Integer
+        Dim penLine As New Pen(C_線色)
 
         For i = 0 To Me.Count - 1
             Dim KMK As WK_KAMOKU = Me(i)
@@ -851,8 +852,9 @@ Public Class LIST_KAMOKU
                 X = N_MONTH.P_IMAGE.Width
             End If
 
-            g.DrawLine(New Pen(C_線色), 0, KMK.Box.Bottom - 1, X - 1, KMK.Box.Bottom - 1)
+            g.DrawLine(penLine, 0, KMK.Box.Bottom - 1, X - 1, KMK.Box.Bottom - 1)
         Next
+        penLine.Dispose()
 
     End Sub
 

@@ -273,7 +273,7 @@ Public Class NenkanSidoUtility
                 '  線を描く場合
                 If Not blnPrint Then g.DrawLine(New Pen(Color.Black), 0, 0, intW - 1, intH - 1)
 
-            ' This branch reads four entries, so lstColor must hold at least four colours here;
+            ' This branch reads up to four entries; with three the right triangle stays white, and
             ' any beyond the fourth are ignored.
             Case Else
 
@@ -315,7 +315,7 @@ Public Class NenkanSidoUtility
                 g.FillPath(New SolidBrush(lstColor(0)), gpH1)
                 g.FillPath(New SolidBrush(lstColor(1)), gpH2)
                 g.FillPath(New SolidBrush(lstColor(2)), gpH3)
-                g.FillPath(New SolidBrush(lstColor(3)), gpH4)
+                If lstColor.Count > 3 Then g.FillPath(New SolidBrush(lstColor(3)), gpH4)
 
                 '  線を描く場合
                 If Not blnPrint Then

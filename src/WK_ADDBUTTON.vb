@@ -26,10 +26,12 @@ Public Class WK_ADDBUTTON
         '枠線の位置
         Me.Box = New Drawing.Rectangle(cX, cY, 30, Me.KMK.Box.Height / 2)
         '枠線で囲む
-        g.FillRectangle(New Drawing.SolidBrush(C_単元追加ボタン), Me.Box)
+        Using br As New Drawing.SolidBrush(C_単元追加ボタン)
+            g.FillRectangle(br, Me.Box)
+        End Using
         ' The border is drawn after the fill so the fill does not cover it. The bevel is drawn
         ' last, over both.
-        g.DrawRectangle(New Drawing.Pen(Color.Black), Me.Box)
+        g.DrawRectangle(Drawing.Pens.Black, Me.Box)
         '描画
         DrawString(g, Me.Box, Color.Black, "＋", TextType.単元追加, Nothing)
         '立体的に見せる

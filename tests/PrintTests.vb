@@ -55,7 +55,9 @@ Public Class PrintTests
     Public Sub J19_行事覧月横_行が科目で列が月_授業日数ゼロの月は列が無い()
         Using f = TestEnv.OpenForm()
             Dim r = Dialog(2).CreateReport()
-            Box(r, NenkanSidoUtility.TateString("国語"))
+            Dim hd = Box(r, NenkanSidoUtility.TateString("国語")), x3 = Box(r, "標準時数").Left
+            '行事予定の後の科目の行にも時数と標準時数の境の縦線
+            Assert.Contains(r.Pages(0).OfType(Of Line), Function(l) Math.Abs(l.X1 - x3) < 0.001 AndAlso l.Y1 <= hd.Top + 0.001 AndAlso l.Y2 >= hd.Top + hd.Height - 0.001)
             Dim m4 = Box(r, "4月"), m5 = Box(r, "5月")
             Dim t = Boxes(r).First(Function(x) x.Text = "おおきなかぶ" AndAlso x.Left > m5.Left - 0.001)
             Assert.True(t.Left < m5.Left + m5.Width)
@@ -113,6 +115,8 @@ Public Class PrintTests
             Assert.Equal(NenkanSidoUtility.PrintColorImage(1, 1, True, False, True, False, False).GetPixel(0, 0).ToArgb(), at("かぼちゃのつる").ToArgb())
             Assert.Equal(Color.White.ToArgb(), at("はしのうえのおおかみ").ToArgb())
             Assert.Equal(Color.White.ToArgb(), at("ひらがなをかこう").ToArgb())
+            '×状で３色なら右は白
+            Assert.Equal(Color.White.ToArgb(), NenkanSidoUtility.PrintColorImage(40, 20, True, New List(Of Color) From {Color.Red, Color.Blue, Color.Green}).GetPixel(35, 10).ToArgb())
         End Using
     End Sub
 

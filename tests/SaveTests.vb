@@ -26,6 +26,12 @@ Public Class SaveTests
     <Fact>
     Public Sub J12_閉じると保存され起動し直すと戻る()
         Dim f = TestEnv.OpenForm()
+        '閉じるのを取り消されたら画面はそのまま使える
+        Dim 取消 As System.ComponentModel.CancelEventHandler = Sub(s, e) e.Cancel = True
+        AddHandler f.Closing, 取消
+        f.btnClose.PerformClick()
+        Assert.False(f.IsDisposed)
+        RemoveHandler f.Closing, 取消
         Dim k = Kamoku(), a = k.TANGEN(0)
         '時数を増やし、先頭の単元を最後へ
         f.pnlSido.ChangeJisuu(a, 1)

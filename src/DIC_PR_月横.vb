@@ -157,7 +157,7 @@ Public Class DIC_PR_月横
         hd.Text = NenkanSidoUtility.TateString(DAT.KamokuNm)
 
         '出力最大行数の取得
-        Dim lngHedder As Integer = CInt(DAT.GetMaxLines(lstMonth))
+        Dim lngHedder As Integer = DAT.GetMaxLines(lstMonth)
 
         '横線線分の長さを更新
         For Each intMonth As Integer In lstMonth
@@ -219,7 +219,7 @@ Public Class DIC_PR_月横
         _LineH.Y2 = DAT.PrintH
 
         ' The next print position is just below the bottom rule.
-        Return DAT.PrintH + 0.004
+        Return DAT.PrintH + NenkanSidoConst.P_線の半分
 
     End Function
 

@@ -32,7 +32,7 @@ Public Class DIC_PR_月縦
         ' this or the list index throws.
         Dim Lines As Integer = 0
         For Each kmk As WK_KAMOKU In lstKamoku
-            Dim intLines As Integer = CInt(kmk.GetMaxLines(lstMonth) + 1)
+            Dim intLines As Integer = kmk.GetMaxLines(lstMonth) + 1
             If intLines > Lines Then Lines = intLines
         Next
         If Lines < 3 Then Lines = 3
@@ -209,7 +209,7 @@ Public Class DIC_PR_月縦
         _LineH.Y1 = mon.PrintH
         _LineH.Y2 = mon.PrintH
 
-        Return mon.PrintH + 0.004
+        Return mon.PrintH + NenkanSidoConst.P_線の半分
 
     End Function
 

@@ -348,8 +348,7 @@ Public Class F_NenkanSido
     End Function
 
     Private Function SetTC_PRINT_DEFAULT() As TC_PRINT_DEFAULT
-        Dim tbl = G_TC.L_TC_PRINT_DEFAULT.FindData(Me.Name)
-        Return tbl
+        Return G_TC.L_TC_PRINT_DEFAULT.FindData(Me.Name)
     End Function
 
 

@@ -451,11 +451,7 @@ Public Class LIST_KAMOKU
         ' empty list the height is 0 and the Bitmap constructor throws ArgumentException.
         P_IMAGE1 = New Bitmap(C_科目幅, N * N_行事予定高さ + G * N_科目高さ)
 
-        Dim Y As Integer = 0
-
-        Dim _Gra As Graphics = Graphics.FromImage(P_IMAGE1)
-
-        Using _Gra
+        Using _Gra As Graphics = Graphics.FromImage(P_IMAGE1)
 
             For Each KMK As WK_KAMOKU In N_KAMOKU
 

@@ -86,7 +86,7 @@ Public Class NenkanSidoUtility
 
                             ' デフォルトの大きさより小さくならないように設定
                             If s.Width <= r.Width AndAlso s.Height <= r.Height Then Exit While
-                            If fsize <= 6 Then Exit While
+                            If fsize <= P_最小フォントサイズ Then Exit While
 
                             '  縦幅が収まらない場合には、すこしフォントを小さくする
                             fsize = fsize - 0.5
@@ -112,7 +112,7 @@ Public Class NenkanSidoUtility
                         s = g.MeasureString(thisText, thisFont)
                         ' デフォルトの大きさより小さくならないように設定
                         If s.Width <= r.Width Then Exit While
-                        If fsize <= 6 Then Exit While
+                        If fsize <= P_最小フォントサイズ Then Exit While
                         '  横幅が収まらない場合には、すこしフォントを小さくする
                         fsize = fsize - 0.5
                     End While

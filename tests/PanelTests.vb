@@ -11,7 +11,7 @@ Public Class PanelTests
     End Function
 
     <Fact>
-    Public Sub J1_学年1の計画に教科書から取り込んだ科目と単元が並ぶ()
+    Public Sub 学年1の計画に教科書から取り込んだ科目と単元が並ぶ()
         Using f = TestEnv.OpenForm()
             Assert.Equal(0, N_KAMOKU(0).SeqNo)
             Dim subj = N_KAMOKU.Where(Function(k) k.SeqNo <> 0).ToList()
@@ -33,7 +33,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J3_拡大縮小は端で止まる()
+    Public Sub 拡大縮小は端で止まる()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido
             Dim w = N_DAYW, m = p.P_HS.Maximum, h = N_科目高さ
@@ -60,7 +60,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J10_時数表示は月の単元時数を合計する()
+    Public Sub 時数表示は月の単元時数を合計する()
         Using f = TestEnv.OpenForm()
             Dim vh = f.pnlSido.P_VS.LargeChange
             f.chkJisuu.Checked = True
@@ -79,7 +79,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J5_時数の増減で後ろの単元がずれ1未満にならない()
+    Public Sub 時数の増減で後ろの単元がずれ1未満にならない()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido, k = Kamoku()
             Dim t = k.TANGEN(0), nx = k.TANGEN(1)
@@ -97,7 +97,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J6_移動マークを最後の単元の後ろまで引くと最後になる()
+    Public Sub 移動マークを最後の単元の後ろまで引くと最後になる()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido, k = Kamoku()
             Dim a = k.TANGEN(0), z = k.TANGEN.Last
@@ -115,7 +115,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J7_J8_削除と復元と自作単元()
+    Public Sub 削除と復元と自作単元()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido, k = Kamoku()
             Dim n = k.TANGEN.Count
@@ -157,7 +157,7 @@ Public Class PanelTests
     End Function
 
     <Fact>
-    Public Sub J9_項目を選ぶと結び付いた単元だけ色が付く()
+    Public Sub 項目を選ぶと結び付いた単元だけ色が付く()
         Using f = TestEnv.OpenForm()
             Dim all = N_KAMOKU.SelectMany(Function(k) k.TANGEN).ToList()
             Assert.Equal(clsGlobal.C_TCN.L_TC_BUNRUI_KOMOKU.Count + 1, f.cmbColor.Items.Count)
@@ -190,7 +190,7 @@ Public Class PanelTests
     End Function
 
     <Fact>
-    Public Sub J2_スクロールした先で行事予定の下マークを押すと次の行が出る()
+    Public Sub スクロールした先で行事予定の下マークを押すと次の行が出る()
         Using f = TestEnv.OpenForm()
             Dim p = f.pnlSido
             Dim S = N_UPDOWN.First(Function(x) Not x.Up)
@@ -202,7 +202,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J4_単元の上で止まると名前が出る()
+    Public Sub 単元の上で止まると名前が出る()
         Using f = TestEnv.OpenForm()
             Dim t = Kamoku().TANGEN(1)
             Mouse(f.pnlSido, "OnMouseMove", Screen(f.pnlSido, t.Box))
@@ -217,7 +217,7 @@ Public Class PanelTests
     End Sub
 
     <Fact>
-    Public Sub J21_デバッグ出力に科目と単元と枠()
+    Public Sub デバッグ出力に科目と単元と枠()
         Environment.SetEnvironmentVariable("NENKAN_CHOKOZAI", "1")
         Dim sw As New IO.StringWriter, o = Console.Out
         Try

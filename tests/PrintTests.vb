@@ -30,7 +30,7 @@ Public Class PrintTests
     End Function
 
     <Fact>
-    Public Sub J19_月別単元配当表_科目の列に月ごとの単元と時数_合計出力で合計行()
+    Public Sub 月別単元配当表_科目の列に月ごとの単元と時数_合計出力で合計行()
         Using f = TestEnv.OpenForm()
             Dim r = Dialog(1).CreateReport()
             Assert.Single(r.Pages)
@@ -52,7 +52,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J19_行事覧月横_行が科目で列が月_授業日数ゼロの月は列が無い()
+    Public Sub 行事覧月横_行が科目で列が月_授業日数ゼロの月は列が無い()
         Using f = TestEnv.OpenForm()
             Dim r = Dialog(2).CreateReport()
             Dim hd = Box(r, NenkanSidoUtility.TateString("国語")), x3 = Box(r, "標準時数").Left
@@ -70,7 +70,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J19_道徳時系列_月ごとに道徳の内容項目を持つ単元_休日は赤()
+    Public Sub 道徳時系列_月ごとに道徳の内容項目を持つ単元_休日は赤()
         Using f = TestEnv.OpenForm()
             Dim r = Dialog(3).CreateReport()
             Box(r, "光村図書")
@@ -85,7 +85,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J19_道徳内容項目別_項目の行に各科目の単元()
+    Public Sub 道徳内容項目別_項目の行に各科目の単元()
         Using f = TestEnv.OpenForm()
             Dim r = Dialog(4).CreateReport()
             Dim a1 = Box(r, "A(1) 善悪の判断、自律、自由と責任")
@@ -99,7 +99,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J19_パネル形式_選んだ項目の単元に欄の番号の色と凡例()
+    Public Sub パネル形式_選んだ項目の単元に欄の番号の色と凡例()
         Using f = TestEnv.OpenForm()
             '色1は空欄、色2に項目
             Dim r = Dialog(0, Sub(i)
@@ -141,7 +141,7 @@ Public Class PrintTests
     End Function
 
     <Fact>
-    Public Sub J20_Excel_月別単元配当表_見出しと月ごとの単元と合計()
+    Public Sub Excel_月別単元配当表_見出しと月ごとの単元と合計()
         Using f = TestEnv.OpenForm()
             Dim ws = Export(1)
             Dim k = Cell(ws, "国語")
@@ -167,7 +167,7 @@ Public Class PrintTests
     End Sub
 
     <Fact>
-    Public Sub J20_Excel_道徳内容項目別_項目の行に各科目の単元()
+    Public Sub Excel_道徳内容項目別_項目の行に各科目の単元()
         Using f = TestEnv.OpenForm()
             Dim ws = Export(4)
             Assert.Equal("内容項目", ws.Cell(2, 1).GetString())

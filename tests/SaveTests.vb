@@ -24,7 +24,7 @@ Public Class SaveTests
     End Function
 
     <Fact>
-    Public Sub J12_閉じると保存され起動し直すと戻る()
+    Public Sub 閉じると保存され起動し直すと戻る()
         Dim f = TestEnv.OpenForm()
         '閉じるのを取り消されたら画面はそのまま使える
         Dim 取消 As System.ComponentModel.CancelEventHandler = Sub(s, e) e.Cancel = True
@@ -50,7 +50,7 @@ Public Class SaveTests
     End Sub
 
     <Fact>
-    Public Sub J11_学年を変えると前の学年が保存されその学年の計画になる()
+    Public Sub 学年を変えると前の学年が保存されその学年の計画になる()
         Using f = TestEnv.OpenForm()
             Dim t = Kamoku().TANGEN(0)
             f.pnlSido.ChangeJisuu(t, 1)

@@ -40,7 +40,7 @@ Public Class SettingsTests
     End Function
 
     <Fact>
-    Public Sub J13_科目を加えると計画に行が出る()
+    Public Sub 科目を加えると計画に行が出る()
         Using f = TestEnv.OpenForm()
             Assert.DoesNotContain(N_KAMOKU, Function(k) k.KamokuNm = "音楽")
             答える(Of PRJ_Syuuan.F_KamokuGakutan)(
@@ -54,7 +54,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J15_休日の行事を加えると赤の行と授業日数に出る()
+    Public Sub 休日の行事を加えると赤の行と授業日数に出る()
         Using f = TestEnv.OpenForm()
             Dim 日 As New Date(G_Nendo, 6, 15)
             Dim 日数 = N_MONTH(6).DAYS
@@ -67,7 +67,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J16_学期を変えると授業日数と枠の学期が変わる()
+    Public Sub 学期を変えると授業日数と枠の学期が変わる()
         Using f = TestEnv.OpenForm()
             Assert.Contains(N_KAMOKU.Skip(1).SelectMany(AddressOf 枠), Function(j) j.GAKI = 3)
             Dim X9 = N_MONTH(9).X
@@ -90,7 +90,7 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub J17_月の標準時数を変えると枠の数が変わる()
+    Public Sub 月の標準時数を変えると枠の数が変わる()
         Using f = TestEnv.OpenForm()
             Dim k = N_KAMOKU(1)
             Dim seq = ComShare.clsUtil.科目連番変換(k.SubjectCd, k.SeqNo, k.BaseFlg)
